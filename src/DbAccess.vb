@@ -7,7 +7,7 @@ Imports System.Text
 Public Class DbAccess
 
     '--MySQL接続クラス
-    Private MySQL_Server_IP As String = "203.0.113.80"   'データベースサーバ名
+    Private MySQL_Server_IP As String = If(Environment.GetEnvironmentVariable("MYSQL_SERVER"), "203.0.113.80")   'データベースサーバ名（MYSQL_SERVER で変更可）
     Private MySQL_SslMode As MySql.Data.MySqlClient.MySqlSslMode = MySql.Data.MySqlClient.MySqlSslMode.Preferred         'SSl接続：ssl-mode=Preferd / なし：ssl-mode=none
     Private MySQL_Port As UInteger = 53939UI    'ポート番号
     Private MySQL_UserID As String = "app-user"  'ユーザーID
