@@ -95,7 +95,7 @@ Public Class FrmEnemy
                         ' the copied table.
                         Dim dr As DataRow = dt.Rows(DataGridView.CurrentRow.Index)
                         ' List mode sends three values including NAME_EN, which the grid does not
-                        ' show. Add mode sends only two.
+                        ' show. Add mode sends three too, with no NAME_EN.
                         Dim str(2) As String
 
                         str(0) = dr("LV").ToString
@@ -107,7 +107,7 @@ Public Class FrmEnemy
                 End If
 
             Else
-                Dim str(1) As String
+                Dim str(2) As String
 
                 str(0) = txt_Lv.Text
                 str(1) = txt_Name.Text
