@@ -52,7 +52,7 @@ Public Class FrmTwitterAPI
     Private Sub Cheng_Key_Table()
 
         'キーデーブル用の構造を作成
-        APIKey_Table.Clear()
+        APIKey_Table = New DataTable
         APIKey_Table.Columns.Add("ID")
         APIKey_Table.Columns.Add("Key_CK")
         APIKey_Table.Columns.Add("Key_CS")
