@@ -325,6 +325,9 @@ Public Class FrmMain
         If Thread_MySQL_InsertText.IsAlive Then
             Thread_MySQL_InsertText.Abort()
         End If
+        If Thread_Start_MySQL.IsAlive Then
+            Thread_Start_MySQL.Abort()
+        End If
     End Sub
     Public Sub OutPut_XML_Data()
         Try
