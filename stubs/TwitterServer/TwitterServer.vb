@@ -86,8 +86,13 @@ Module TwitterServer
         SyncLock Posts
             sent = Posts.Count
         End SyncLock
+        ' The first keep-alive line sends the headers at once.
+        Dim lines As New StringBuilder
         While True
-            Dim lines As New StringBuilder
+            Dim bytes = Encoding.UTF8.GetBytes(If(lines.Length = 0, vbCrLf, lines.ToString()))
+            output.Write(bytes, 0, bytes.Length)
+            output.Flush()
+            lines.Clear()
             SyncLock Posts
                 If Posts.Count = sent Then Monitor.Wait(Posts, 5000)
                 For Each post In Posts.Skip(sent).Where(Function(p) track.Any(Function(phrase) Matches(p.Text, phrase)))
@@ -95,9 +100,6 @@ Module TwitterServer
                 Next
                 sent = Posts.Count
             End SyncLock
-            Dim bytes = Encoding.UTF8.GetBytes(If(lines.Length = 0, vbCrLf, lines.ToString()))
-            output.Write(bytes, 0, bytes.Length)
-            output.Flush()
         End While
     End Sub
 
