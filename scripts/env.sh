@@ -31,7 +31,8 @@ detach() { local log=$1; shift; setsid "$@" >"$log" 2>&1 </dev/null & }
 listening() { (exec 3<>"/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
 wait_for() { for _ in $(seq 120); do "$@" && return 0; sleep 0.5; done; echo "timed out: $*" >&2; return 1; }
 
-SOCKET=$RUN/mariadb.sock
+# A fixed socket, so that a server started from another checkout is found too.
+SOCKET=/tmp/gbf-mariadb.sock
 if ! listening 53939; then
   if [ ! -d "$RUN/mariadb/mysql" ]; then
     mariadb-install-db --no-defaults --user=root --datadir="$RUN/mariadb" --skip-test-db \

@@ -16,6 +16,25 @@ Public Class WatchTests
         Return main
     End Function
 
+    Private Shared Function StartApi() As FrmMain
+        File.WriteAllLines("TokenKeyList.csv", {"ID,Key_CK,Key_CS,Key_AT,Key_AS", "1,ck,cs,at,as"})
+        Dim main = Ui.ShowMain()
+        main.TwitterAPI_Mode.PerformClick()
+        main.Set_Enemy_File({"120", "ティアマト", "Tiamat"})
+        main.btn_Start.PerformClick()
+        Ui.Pump(3000)
+        Return main
+    End Function
+
+    Private Shared Sub AssertExitEnds(main As FrmMain, ParamArray threadNames() As String)
+        Dim threads = threadNames.Select(
+            Function(name) CType(GetType(FrmMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), Thread)).ToList()
+        Assert.All(threads, Sub(t) Assert.True(t.IsAlive))
+        main.ExitMenuItem.PerformClick()
+        Assert.True(main.IsDisposed)
+        Assert.All(threads, Sub(t) Assert.True(t.Join(5000)))
+    End Sub
+
     <Fact>
     Public Sub DB_Select_mode_puts_each_new_rescue_of_the_raid_on_top_and_on_the_clipboard()
         Db.Reset()
@@ -48,13 +67,9 @@ Public Class WatchTests
             Sub()
                 Dim main = StartDbSelect()
                 Ui.WaitFor(Function() main.TextBox.Text <> String.Empty)
-                Dim threads = {"Thread_MySQL_InsertText", "Thread_Start_MySQL"}.Select(
-                    Function(name) CType(GetType(FrmMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(main), Thread)).ToList()
-                Assert.All(threads, Sub(t) Assert.True(t.IsAlive))
-                main.ExitMenuItem.PerformClick()
-                Assert.True(main.IsDisposed)
-                Assert.All(threads, Sub(t) Assert.True(t.Join(5000)))
+                AssertExitEnds(main, "Thread_MySQL_InsertText", "Thread_Start_MySQL")
             End Sub)
+        Ui.Run(Sub() AssertExitEnds(StartApi(), "Thread_InsertText", "Thread_Start_CoreTweet"))
     End Sub
 
     <Fact>
@@ -85,12 +100,7 @@ Public Class WatchTests
         Db.Reset()
         Ui.Run(
             Sub()
-                File.WriteAllLines("TokenKeyList.csv", {"ID,Key_CK,Key_CS,Key_AT,Key_AS", "1,ck,cs,at,as"})
-                Dim main = Ui.ShowMain()
-                main.TwitterAPI_Mode.PerformClick()
-                main.Set_Enemy_File({"120", "ティアマト", "Tiamat"})
-                main.btn_Start.PerformClick()
-                Ui.Pump(3000)
+                Dim main = StartApi()
                 Dim id = Ui.NewId()
                 Dim text = id & " :参戦ID" & vbLf & "参加者募集！" & vbLf & "Lv120 ティアマト"
                 Ui.Tweet("alice", text)
