@@ -86,7 +86,7 @@ Namespace CoreTweet.Streaming
         Public Iterator Function Filter(track As String) As IEnumerable(Of StreamingMessage)
             Dim url = If(Environment.GetEnvironmentVariable("TWITTER_URL"), "https://stream.twitter.com").TrimEnd("/"c) & "/1.1/statuses/filter.json"
             Dim form As New Dictionary(Of String, String) From {{"track", track}}
-            Dim body = Encoding.UTF8.GetBytes("track=" & Uri.EscapeDataString(track))
+            Dim body = Encoding.UTF8.GetBytes(String.Join("&", form.Select(Function(p) p.Key & "=" & Uri.EscapeDataString(p.Value))))
             Dim request = CType(WebRequest.Create(url), HttpWebRequest)
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"

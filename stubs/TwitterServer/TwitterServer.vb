@@ -41,7 +41,7 @@ Module TwitterServer
         Try
             Select Case request.HttpMethod & " " & request.Url.AbsolutePath
                 Case "POST /1.1/statuses/update.json"
-                    Dim form = ParseQuery(New StreamReader(request.InputStream, Encoding.UTF8).ReadToEnd())
+                    Dim form = ReadForm(request)
                     Dim post As Post
                     SyncLock Posts
                         post = New Post With {.Id = Posts.Count + 1, .ScreenName = form("screen_name"), .Text = form("status"), .Time = Date.Now}
@@ -51,9 +51,10 @@ Module TwitterServer
                     Respond(context, "application/json", post.ToJson())
                 Case "GET /search"
                     Dim query = ParseQuery(request.Url.Query.TrimStart("?"c))
+                    Dim q = If(query.ContainsKey("q"), query("q"), "")
                     Dim html As New StringBuilder("<!DOCTYPE html><html><head><meta charset=""utf-8""><title>Search</title></head><body>")
                     SyncLock Posts
-                        For Each post In Posts.AsEnumerable().Reverse().Where(Function(p) Matches(p.Text, If(query.ContainsKey("q"), query("q"), "")))
+                        For Each post In Posts.AsEnumerable().Reverse().Where(Function(p) Matches(p.Text, q))
                             html.Append("<article><b>@" & SecurityElement.Escape(post.ScreenName) & "</b> <time>" & post.Time.ToString("o") & "</time><p>" & SecurityElement.Escape(post.Text) & "</p></article>")
                         Next
                     End SyncLock
@@ -63,8 +64,7 @@ Module TwitterServer
                         context.Response.StatusCode = 401
                         Respond(context, "application/json", "{""errors"":[{""message"":""Authorization Required""}]}")
                     Else
-                        Dim track = ParseQuery(New StreamReader(request.InputStream, Encoding.UTF8).ReadToEnd())("track").Split(","c)
-                        Stream(context, track)
+                        Stream(context, ReadForm(request)("track").Split(","c))
                     End If
                 Case Else
                     context.Response.StatusCode = 404
@@ -115,6 +115,10 @@ Module TwitterServer
             result(Uri.UnescapeDataString(parts(0).Replace("+", " "))) = If(parts.Length = 2, Uri.UnescapeDataString(parts(1).Replace("+", " ")), "")
         Next
         Return result
+    End Function
+
+    Private Function ReadForm(request As HttpListenerRequest) As Dictionary(Of String, String)
+        Return ParseQuery(New StreamReader(request.InputStream, Encoding.UTF8).ReadToEnd())
     End Function
 
     Private Sub Respond(context As HttpListenerContext, contentType As String, body As String)
