@@ -2,7 +2,7 @@
 # and starts the services the program talks to when they are not running yet:
 #   MariaDB on 127.0.0.1:53939 with db/schema.sql (loaded once), data in .run/mariadb
 #   the Twitter stand-in server on 127.0.0.1:$TWITTER_PORT
-#   Xvfb on :99 when there is no display
+#   Xvfb when there is no display that answers
 # and sets the settings that point the program at them. Extra Debian packages may be named as
 # arguments.
 set -euo pipefail
@@ -55,10 +55,17 @@ if ! listening "$TWITTER_PORT"; then
   wait_for listening "$TWITTER_PORT"
 fi
 
-if [ -z "${DISPLAY:-}" ]; then
-  export DISPLAY=:99
-  if [ ! -S /tmp/.X11-unix/X99 ]; then
-    detach "$RUN/xvfb.log" Xvfb :99 -screen 0 1280x1024x24 -nolisten tcp
-    wait_for test -S /tmp/.X11-unix/X99
+# A display that answers: the one given, else this folder's Xvfb, else a new Xvfb on a free
+# display number (a stale socket from a server that is gone doesn't count).
+answers() { xkbcomp -w 0 "$DISPLAY" /dev/null >/dev/null 2>&1; }
+if [ -z "${DISPLAY:-}" ] || ! answers; then
+  DISPLAY=:$(cat "$RUN/xvfb.display" 2>/dev/null || true)
+  if ! answers; then
+    rm -f "$RUN/xvfb.display"
+    detach "$RUN/xvfb.log" Xvfb -displayfd 3 -screen 0 1280x1024x24 -nolisten tcp 3>"$RUN/xvfb.display"
+    wait_for test -s "$RUN/xvfb.display"
+    DISPLAY=:$(cat "$RUN/xvfb.display")
+    wait_for answers || { cat "$RUN/xvfb.log" >&2; exit 1; }
   fi
+  export DISPLAY
 fi
