@@ -507,7 +507,10 @@ Public Class FrmMain
         Loop_Flag = False
 
         ' Joining blocks the UI thread until each worker loop sees Loop_Flag cleared and its inner
-        ' thread finishes.
+        ' thread finishes. The stream thread waits for the next post, so it is aborted.
+        If Thread_Start_CoreTweet.IsAlive = True Then
+            Thread_Start_CoreTweet.Abort()
+        End If
         If Thread_InsertText.IsAlive = True Then
             Thread_InsertText.Join()
         End If
@@ -612,7 +615,8 @@ Public Class FrmMain
 
     Private Function Parse_String_ID(ByVal E_ID As String) As String
         Dim RegExp_Match As MatchCollection = Regex.Matches(E_ID, Pattern_String)
-        ' Only the first match is used. Text with no match makes the indexer throw.
+        ' Only the first match is used. Text with no match gives an empty string.
+        If RegExp_Match.Count = 0 Then Return String.Empty
         Return RegExp_Match(0).Value.Substring(0, 8)
     End Function
 
@@ -627,7 +631,7 @@ Public Class FrmMain
                     SetTextBox(Enemy_text)
                     Old_Enemy_text = Enemy_text
                     Clipboard_String = Parse_String_ID(Enemy_text)
-                    Set_Clipboard_Thread()
+                    If Clipboard_String <> String.Empty Then Set_Clipboard_Thread()
                 End If
             End While
             ' The stream thread is joined after Loop_Flag clears, so this thread ends only after
@@ -644,8 +648,8 @@ Public Class FrmMain
                 If TypeOf message Is StatusMessage Then
                     CoreTweet_Status = CType(message, StatusMessage).Status
                     Enemy_text = $"{CoreTweet_Status.User.ScreenName}:{vbCrLf}{CoreTweet_Status.Text}" & vbCrLf
-                    ' Loop_Flag is checked only after a message arrives, so stopping waits for the
-                    ' next streamed message.
+                    ' Loop_Flag is checked only after a message arrives, so Stop aborts this thread
+                    ' rather than wait for the next streamed message.
                     If Not Loop_Flag Then Exit For
                 ElseIf TypeOf message Is EventMessage Then
                     CoreTweet_EventMessage = CType(message, EventMessage)
@@ -653,8 +657,11 @@ Public Class FrmMain
                     If Not Loop_Flag Then Exit For
                 End If
             Next
+        Catch ex As ThreadAbortException
+            ' Stop or Exit ended the thread: nothing to report.
         Catch ex As Exception
-            Throw
+            Log_Write(ex)
+            MessageBox.Show(ex.ToString, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 #End Region
@@ -693,8 +700,11 @@ Public Class FrmMain
                 End If
                 Thread.Sleep(500)
             End While
+        Catch ex As ThreadAbortException
+            ' Exit ended the thread: nothing to report.
         Catch ex As Exception
-            Throw
+            Log_Write(ex)
+            MessageBox.Show(E_str1 & vbCrLf & E_str2 & vbCrLf & ex.ToString, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             DbAccess.Db_close()
         End Try

@@ -101,20 +101,39 @@ Public Class WatchTests
         Ui.Run(
             Sub()
                 Dim main = StartApi()
+                ' A post of the raid with no battle ID is shown and copies nothing.
+                Ui.Tweet("bob", "参加者募集中！" & vbLf & "Lv120 ティアマト")
+                Ui.WaitFor(Function() main.TextBox.Text.StartsWith("bob:"))
                 Dim id = Ui.NewId()
                 Dim text = id & " :参戦ID" & vbLf & "参加者募集！" & vbLf & "Lv120 ティアマト"
                 Ui.Tweet("alice", text)
                 Ui.WaitFor(Function() main.TextBox.Text.StartsWith("alice:" & vbCrLf & text))
                 Ui.WaitFor(Function() Clipboard.GetText() = id)
 
-                ' Stop waits for the stream's next post.
-                Dim poster As New Thread(Sub()
-                                             Thread.Sleep(1000)
-                                             Ui.Tweet("bob", Ui.NewId() & " :参戦ID" & vbLf & "Lv120 ティアマト")
-                                         End Sub)
-                poster.Start()
+                ' Stop doesn't wait for the stream's next post.
                 main.btn_Stop.PerformClick()
                 Assert.True(main.btn_Start.Enabled)
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A_watch_that_cannot_start_reports_the_error_and_can_be_stopped()
+        ' API mode with no saved keys, and DB Select mode with the database out of reach.
+        For Each api In {True, False}
+            Ui.DatabaseDown(Sub() Ui.Run(
+                Sub()
+                    File.WriteAllLines("EnemysList.csv", {"ID,TAB_NAME", "0,1.0"})
+                    File.WriteAllLines("EnemyNameList.csv", {"ID,LV,NAME,NAME_EN"})
+                    Dim main = Ui.ShowMain()
+                    Dim mode = If(api, main.TwitterAPI_Mode, main.DBSelect_Mode)
+                    mode.PerformClick()
+                    main.Set_Enemy_File({"120", "ティアマト", "Tiamat"})
+                    main.btn_Start.PerformClick()
+                    Ui.WaitFor(Function() Ui.Messages.Any())
+                    Assert.StartsWith(If(api, "エラー: System.NullReferenceException", "エラー: データベースに接続できませんでした"), Ui.Messages.Single())
+                    main.btn_Stop.PerformClick()
+                    Assert.True(main.btn_Start.Enabled)
+                End Sub))
+        Next
     End Sub
 End Class
