@@ -187,7 +187,7 @@ Public Class DbEntity
         Select_SQL.Append(" '" & Esc_Str(Contents) & "',")
         Select_SQL.Append(" '" & Esc_Str(IPaddr) & "',")
         Select_SQL.Append(" '" & Esc_Str(HostName) & "',")
-        Select_SQL.Append(" '" & Req_Time & "',")
+        Select_SQL.Append(" '" & Req_Time.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "',")
         Select_SQL.Append(" '" & Req_Part & "' ")
         ' The aggregate makes this select return exactly one row even when the table is empty, so
         ' each call inserts exactly one request.

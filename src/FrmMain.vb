@@ -445,6 +445,7 @@ Public Class FrmMain
             Next
             dt.Rows.Add(dr)
         Loop
+        parser.Close()
 
     End Sub
 

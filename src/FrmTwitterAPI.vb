@@ -70,8 +70,8 @@ Public Class FrmTwitterAPI
 
         APIKey_Table.Rows.Add(Key_Row)
 
-        ' The file is written before the mode switch, so a failed write is only logged and leaves
-        ' the mode and the main window's table unchanged.
+        ' The file is written before the mode switch, so a failed write is logged and shown, and
+        ' leaves the mode and the main window's table unchanged.
         FrmMain.SaveToCSV(APIKey_Table, FrmMain.Token_FileName, True, FrmMain.Comma_str, Nothing, Nothing)
 
     End Sub
@@ -110,6 +110,7 @@ Public Class FrmTwitterAPI
             End If
         Catch ex As Exception
             FrmMain.Log_Write(ex)
+            MessageBox.Show(ex.ToString, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

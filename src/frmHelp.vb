@@ -75,6 +75,11 @@ Public Class FrmHelp
             End If
         Catch ex As Exception
             FrmMain.Log_Write(ex)
+            FrmMain.DbAccess.Db_close()
+            MessageBox.Show(Commit_miss,
+                            "Error",
+                            MessageBoxButtons.OK,
+                            MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -107,6 +112,7 @@ Public Class FrmHelp
             FrmMain.DbAccess.Db_close()
         Catch ex As Exception
             FrmMain.Log_Write(ex)
+            FrmMain.DbAccess.Db_close()
         End Try
     End Sub
 End Class
