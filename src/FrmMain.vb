@@ -246,15 +246,15 @@ Public Class FrmMain
     End Function
     Private Function Get_APIKey_List_CSV() As DataTable
         Try
-            Dim Enemy_File_DataTable As New DataTable
+            Dim APIKey_File_DataTable As New DataTable
             Dim FilePath As String = Environment.CurrentDirectory & "\" & Token_FileName
             Dim FileExists As Boolean = File.Exists(FilePath)
             If FileExists = True Then
-                ReadCSV(Enemy_File_DataTable, True, Token_FileName, Comma_str, False)
+                ReadCSV(APIKey_File_DataTable, True, Token_FileName, Comma_str, False)
             End If
             ' An empty table is returned when the key file is missing, so Set_API_Settings sees
             ' zero rows and creates no token.
-            Return Enemy_File_DataTable
+            Return APIKey_File_DataTable
         Catch ex As Exception
             Log_Write(ex)
             Return Nothing
