@@ -66,7 +66,7 @@ Public Class FrmEnemy
     End Sub
 
     ''' <summary>
-    ''' Call this and Get_Datatable before showing the form, because Load reads both values.
+    ''' Call this and Set_Datatable before showing the form, because Load reads both values.
     ''' </summary>
     Public Sub Mode_set(mode As Integer)
         Try
@@ -76,7 +76,7 @@ Public Class FrmEnemy
         End Try
     End Sub
 
-    Public Sub Get_Datatable(dt As DataTable)
+    Public Sub Set_Datatable(dt As DataTable)
         Try
             Dt_Enemys = dt
         Catch ex As Exception

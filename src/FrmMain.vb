@@ -103,7 +103,7 @@ Public Class FrmMain
         Try
             lbl_enemy.Text = Nothing
             Dt_Enemy = Get_Enemy_List_Dt()
-            FrmEnemy.Get_Datatable(Dt_Enemy)
+            FrmEnemy.Set_Datatable(Dt_Enemy)
             API_DataTable = Get_APIKey_List_CSV()
             Load_XML_Setting()
         Catch ex As Exception
