@@ -42,8 +42,7 @@ Public Class DbAccess
 
         dbAuth.Database = MySQL_Database
 
-        Dim strConnect As String = dbAuth.ToString
-        mysqlCon.ConnectionString = strConnect
+        mysqlCon.ConnectionString = dbAuth.ToString
         ' Open is not wrapped in Try, so connection errors reach the caller.
         mysqlCon.Open()
 
@@ -64,7 +63,6 @@ Public Class DbAccess
         Try
             Dim dt As New DataTable
             Dim adapter As New MySql.Data.MySqlClient.MySqlDataAdapter(query, mysqlCon)
-            Dim ds As New DataSet
             adapter.Fill(dt)
 
             Return dt

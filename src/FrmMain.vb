@@ -131,10 +131,9 @@ Public Class FrmMain
     Private Function Get_Menubar_Dt() As DataTable
         Try
             Dim FilePath As String = Environment.CurrentDirectory & "\" & EnemyList_File_Name
-            Dim FileExists As Boolean = File.Exists(FilePath)
             ' The cached file always wins, and the database is read only when the file is missing.
             ' The list therefore stays as cached until List_Update rewrites it.
-            If FileExists = True Then
+            If File.Exists(FilePath) Then
                 Dim tmp As New DataTable
                 ReadCSV(tmp, True, EnemyList_File_Name, Comma_str, False)
                 Return tmp
@@ -227,8 +226,7 @@ Public Class FrmMain
         Try
             Dim Enemy_File_DataTable As New DataTable
             Dim FilePath As String = Environment.CurrentDirectory & "\" & Enemy_File_Name
-            Dim FileExists As Boolean = File.Exists(FilePath)
-            If FileExists = True Then
+            If File.Exists(FilePath) Then
                 ReadCSV(Enemy_File_DataTable, True, Enemy_File_Name, Comma_str, False)
                 Return Enemy_File_DataTable
             End If
@@ -248,8 +246,7 @@ Public Class FrmMain
         Try
             Dim APIKey_File_DataTable As New DataTable
             Dim FilePath As String = Environment.CurrentDirectory & "\" & Token_FileName
-            Dim FileExists As Boolean = File.Exists(FilePath)
-            If FileExists = True Then
+            If File.Exists(FilePath) Then
                 ReadCSV(APIKey_File_DataTable, True, Token_FileName, Comma_str, False)
             End If
             ' An empty table is returned when the key file is missing, so Set_API_Settings sees
@@ -346,8 +343,7 @@ Public Class FrmMain
         Try
             Dim FilePath As String = Environment.CurrentDirectory & "\" & APP_Setting_FileName
             Dim xmlSe As New XmlSerializer(GetType(AppSettings))
-            Dim FileExists As Boolean = File.Exists(FilePath)
-            If FileExists = True Then
+            If File.Exists(FilePath) Then
                 Dim file As New StreamReader(FilePath, New UTF8Encoding(False))
                 AppSettings = CType(xmlSe.Deserialize(file), AppSettings)
                 file.Close()
